@@ -97,11 +97,11 @@ Public Class frmExcel
         ' Timer is seconds since midnight as a Double, and assigning it to Integer rounds it. So
         ' the wait is about 0.5 to 1.5 seconds. At 10.6 it rounds to 11 and waits until 12 (1.4
         ' s); at 10.4 it rounds to 10 and waits until 11 (0.6 s).
-        Dim NextTime As Integer = Timer
+        Dim NextTime As Integer = DateAndTime.Timer
         NextTime += 1
         ' Busy-waits on the UI thread, so the form cannot repaint during the wait. Each caller
         ' runs Application.DoEvents first so the new step text is shown before the pause.
-        Do Until Timer >= NextTime
+        Do Until DateAndTime.Timer >= NextTime
         Loop
     End Sub
     Private Sub btnExecute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExecute.Click
