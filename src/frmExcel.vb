@@ -13,9 +13,9 @@ Public Class frmExcel
     End Sub
     ''' <summary>
     ''' Replaces control characters (codes 0 to 31) and codes 127 to 255 with spaces, then trims.
-    ''' column_value is taken ByVal.
+    ''' column_value is taken ByRef, so the caller gets the cleaned value.
     ''' </summary>
-    Public Sub Remove_Non_Printables(ByVal column_value)
+    Public Sub Remove_Non_Printables(ByRef column_value)
 
         ' Remove line feed, carriage return and tab
 
@@ -135,12 +135,9 @@ Public Class frmExcel
 
         If (Len(filename) <> 0) Then
 
-            Dim objAppType As Type
-
-            ' Late-bound through the ProgID, so Excel must be installed and registered. Without it
-            ' objAppType is Nothing and CreateInstance throws.
-            objAppType = Type.GetTypeFromProgID("Excel.Application")
-            objExcel = Activator.CreateInstance(objAppType)
+            ' Late-bound through the ProgID, so Excel, or a class that answers to that ProgID, must
+            ' be present. Without one CreateObject throws.
+            objExcel = CreateObject("Excel.Application")
             ' Kept hidden so the workbook is only read and never shown to the user.
             objExcel.Visible = False
 
@@ -245,6 +242,9 @@ Public Class frmExcel
                     Execution_Label.Text = "Executing" & Chr(13) & Chr(10) & "   Step 7......."
 
                     Application.DoEvents()
+                    Sleep_For_1_Second()
+
+                    Comma_Search(objWS)
 
                     ProgressBar.Value = 8
 
