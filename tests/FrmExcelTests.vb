@@ -110,4 +110,37 @@ Public Class FrmExcelTests
         Execute(form, WriteBook("sheets.xls", {Part("ABC", c:=Nothing)}, {Part(1234567)}))
         Assert.Equal({"Workbook contains 2 worksheets. Workbooks may contain only one worksheet."}, Findings(ReadReport()))
     End Sub
+
+    <Fact>
+    Sub View_OpensTheReportInNotepad()
+        Dim form = OpenForm()
+        ' A Notepad.exe of the test's own, in the current directory where Shell finds it, records its argument.
+        System.IO.File.WriteAllText("Notepad.exe", "#!/bin/sh" & vbLf & "printf '%s\n' ""$1"" > opened.tmp && mv opened.tmp opened.txt" & vbLf)
+        Process.Start("chmod", "+x Notepad.exe").WaitForExit()
+
+        Click(form, "btnView")
+
+        Dim waited = Stopwatch.StartNew()
+        Do Until System.IO.File.Exists("opened.txt") OrElse waited.Elapsed.TotalSeconds > 60
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Equal(Environment.CurrentDirectory & "\report.txt" & vbLf, System.IO.File.ReadAllText("opened.txt"))
+    End Sub
+
+    <Fact>
+    Sub Exit_ClosesTheWholeReport()
+        Dim form = OpenForm()
+        Dim wide = Part(1234567).Concat({"J"}).ToArray()
+        Execute(form, WriteBook("wide.xls", {wide}))
+
+        Click(form, "btnExit")
+        ' Application.Exit leaves a quit message on this thread, which would end the next test's dialogs.
+        Application.DoEvents()
+
+        Using stream As New FileStream("report.txt", FileMode.Open, FileAccess.ReadWrite, FileShare.None),
+              reader As New StreamReader(stream)
+            Assert.EndsWith("End of Report" & vbLf & "   " & vbLf, reader.ReadToEnd())
+        End Using
+        Assert.False(form.Visible)
+    End Sub
 End Class
