@@ -55,7 +55,7 @@ Public Class Sheets
 End Class
 
 Public Class Worksheet
-    ' cells(row - 1)(column - 1) holds what Excel shows as Value: a Double, a String or Nothing.
+    ' cells(row - 1)(column - 1) is the cell as read from the file; Range gives it as Excel's Value.
     Private ReadOnly cells As List(Of Object())
 
     Public ReadOnly Property UsedRange As Range
