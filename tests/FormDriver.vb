@@ -47,7 +47,7 @@ Module FormDriver
         box.Close()
     End Sub
 
-    ' Browses to the file and runs Execute, closing its closing message box.
+    ' Browses to the file (Cancel when it is Nothing) and runs Execute, closing its closing message box.
     Sub Execute(form As Form, file As String)
         Click(form, "btnSelect", Choose(file))
         Click(form, "btnExecute", AddressOf CloseMessage)

@@ -17,10 +17,13 @@ Public Class FrmExcelTests
     End Sub
 
     ' A clean row: a part number with C, D, H and I.
-    Function Part(a As Object, Optional b As Object = "Part", Optional c As Object = 1, Optional d As Object = 3,
+    Shared Function Part(a As Object, Optional b As Object = "Part", Optional c As Object = 1, Optional d As Object = 3,
                   Optional h As Object = "BOM1", Optional i As Object = "12A3456", Optional f As Object = "Acme", Optional g As Object = "G1") As Object()
         Return {a, b, c, d, Nothing, f, g, h, i}
     End Function
+
+    ' A clean row with a tenth column, J.
+    Shared ReadOnly Wide As Object() = Part(1234567).Concat({"J"}).ToArray()
 
     <Fact>
     Sub Execute_CleanBomGivesNoErrors()
@@ -97,13 +100,11 @@ Public Class FrmExcelTests
     <Fact>
     Sub Execute_LayoutFaultsSkipTheCellChecks()
         Dim form = OpenForm()
-        Click(form, "btnSelect", Choose(Nothing))
-        Click(form, "btnExecute", AddressOf CloseMessage)
+        Execute(form, Nothing)
         Assert.Equal("", ReadReport())
 
         ' Ten columns on two sheets: the column check alone reports.
-        Dim wide = Part(1234567).Concat({"J"}).ToArray()
-        Execute(form, WriteBook("wide.xls", {wide}, {wide}))
+        Execute(form, WriteBook("wide.xls", {Wide}, {Wide}))
         Assert.Equal({"Worksheet contains 10 columns. Worksheet must contain exactly nine columns."}, Findings(ReadReport()))
 
         ' Two sheets, the first with cell faults: the sheet check alone reports.
@@ -130,8 +131,7 @@ Public Class FrmExcelTests
     <Fact>
     Sub Exit_ClosesTheWholeReport()
         Dim form = OpenForm()
-        Dim wide = Part(1234567).Concat({"J"}).ToArray()
-        Execute(form, WriteBook("wide.xls", {wide}))
+        Execute(form, WriteBook("wide.xls", {Wide}))
 
         Click(form, "btnExit")
         ' Application.Exit leaves a quit message on this thread, which would end the next test's dialogs.
