@@ -573,10 +573,9 @@ Public Class frmExcel
                         duplicate_found = True
                         ' Duplicate Found
                     ElseIf string_array(duplicate_counter) = concat_string And duplicate_found = True Then
-                        ' duplicate_counter is the position in string_array, not the sheet row.
-                        ' Report ignores the number for this key and prints the sliced key text
-                        ' instead.
-                        Report("Column_A_Duplicate", duplicate_counter, concat_string)
+                        ' The number passed is the length of column A, which Report uses to split
+                        ' the key back into the part number and the parent part number.
+                        Report("Column_A_Duplicate", column_value.Length, concat_string)
 
                         ' Change string_array contents of the duplicate_counter row to show it has been reported
                         string_array(duplicate_counter) = concat_string & "duplicate row"
@@ -1002,8 +1001,8 @@ Public Class frmExcel
                 oWrite.WriteLine("    ")
                 oWrite.WriteLine("   Duplicate IBM Part Number found in Column 'A'. Duplicate" & Chr(13) & Chr(10) & _
                                 "   part numbers are not allowed within the same BOM." & Chr(13) & Chr(10) & _
-                                "   IBM Part Number " & string_value.Substring(0, 7) & " contains a duplicate entry in Column A with Parent BOM Part" & Chr(13) & Chr(10) & _
-                                "   Number of " & string_value.Substring(7, 7) & " in Column I.")
+                                "   IBM Part Number " & string_value.Substring(0, integer_value) & " contains a duplicate entry in Column A with Parent BOM Part" & Chr(13) & Chr(10) & _
+                                "   Number of " & string_value.Substring(integer_value) & " in Column I.")
                 oWrite.WriteLine("    ")
 
             Case "Column_B_Duplicates"

@@ -61,7 +61,9 @@ Public Class FrmExcelTests
             Part(Nothing, "Cable", 2, 1),
             Part(Nothing, Nothing, Nothing, Nothing, Nothing, f:=Nothing, g:=Nothing),
             Part(1000001, "Again"),
-            Part(1000017, h:=vbLf)})
+            Part(1000017, h:=vbLf),
+            Part("A1234"),
+            Part("A1234", "Again")})
 
         Execute(form, book)
 
@@ -93,7 +95,8 @@ Public Class FrmExcelTests
             "Column 'G' (Supplier Part Number) is a required field for row number 15.",
             "Column 'H' (Parent Bill of Material Name) is a required field for row number 15.",
             "Duplicate entry found in column 'B', 'C' and 'D'. Duplicate entries are not allowed. Check to be sure this is not a duplicate entry for the same component. To list multiple suppliers of any one component, Columns 'A', 'B', 'C' and 'D' must be left blank in the 2nd, and subsequent rows for the same part and only Columns 'E', 'F', 'G', 'H' and 'I' should be filled in for each additional supplier. (Column 'E' is not a required field but Columns 'F', 'G', 'H' and 'I' are required for each supplier listed. Error in entry on row 14.",
-            "Duplicate IBM Part Number found in Column 'A'. Duplicate part numbers are not allowed within the same BOM. IBM Part Number 1000001 contains a duplicate entry in Column A with Parent BOM Part Number of 12A3456 in Column I."},
+            "Duplicate IBM Part Number found in Column 'A'. Duplicate part numbers are not allowed within the same BOM. IBM Part Number 1000001 contains a duplicate entry in Column A with Parent BOM Part Number of 12A3456 in Column I.",
+            "Duplicate IBM Part Number found in Column 'A'. Duplicate part numbers are not allowed within the same BOM. IBM Part Number A1234 contains a duplicate entry in Column A with Parent BOM Part Number of 12A3456 in Column I."},
             Findings(ReadReport()))
     End Sub
 
