@@ -100,8 +100,9 @@ Public Class frmExcel
         Dim NextTime As Integer = DateAndTime.Timer
         NextTime += 1
         ' Busy-waits on the UI thread, so the form cannot repaint during the wait. Each caller
-        ' runs Application.DoEvents first so the new step text is shown before the pause.
-        Do Until DateAndTime.Timer >= NextTime
+        ' runs Application.DoEvents first so the new step text is shown before the pause. Timer
+        ' goes back to 0 at midnight, so a wait that runs into midnight ends there.
+        Do Until DateAndTime.Timer >= NextTime Or DateAndTime.Timer < NextTime - 2
         Loop
     End Sub
     Private Sub btnExecute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExecute.Click
