@@ -596,13 +596,13 @@ Public Class frmExcel
 
         ' Check for duplicate entries in column "B", "C" and "D"  - Except if intentional duplicate
 
-        Dim column_value_A As String
         Dim column_value_B As String
+        Dim previous_value_B As String
         Dim column_value_C As String
+        Dim previous_value_C As String
         Dim column_value_D As String
-        Dim column_value_E As String
-        Dim column_value_F As String
-        Dim column_value_I As String
+        Dim previous_value_D As String
+        Dim column_value_A As String
         Dim cell_number As String
 
         Dim row_count As Integer
@@ -615,46 +615,43 @@ Public Class frmExcel
 
             cell_number = "A"
 
-            column_value_I = Trim(objWS.Range(cell_number & loop_counter).Value)
-            Remove_Non_Printables(column_value_I)
+            column_value_A = Trim(objWS.Range(cell_number & loop_counter).Value)
+            Remove_Non_Printables(column_value_A)
 
             ' Only rows with an empty column A are compared here; rows with a part number are
-            ' covered by Column_A_Duplicate_Check. Despite its name, column_value_I holds column
-            ' A.
-            If column_value_I.Length = 0 Then
+            ' covered by Column_A_Duplicate_Check.
+            If column_value_A.Length = 0 Then
 
                 cell_number = "B"
 
-                column_value_A = Trim(objWS.Range(cell_number & loop_counter).Value)
-                Remove_Non_Printables(column_value_A)
+                column_value_B = Trim(objWS.Range(cell_number & loop_counter).Value)
+                Remove_Non_Printables(column_value_B)
 
-                If column_value_A.Length <> 0 Then
+                If column_value_B.Length <> 0 Then
 
                     ' cell_number is still "B", so this reads column B of the previous row.
-                    ' column_value_A holds the current row's B, column_value_C and _D hold C of
-                    ' this and the previous row, and column_value_E and _F hold D.
-                    column_value_B = Trim(objWS.Range(cell_number & loop_counter - 1).Value)
-                    Remove_Non_Printables(column_value_B)
+                    previous_value_B = Trim(objWS.Range(cell_number & loop_counter - 1).Value)
+                    Remove_Non_Printables(previous_value_B)
 
                     cell_number = "C"
 
                     column_value_C = Trim(objWS.Range(cell_number & loop_counter).Value)
                     Remove_Non_Printables(column_value_C)
 
-                    column_value_D = Trim(objWS.Range(cell_number & loop_counter - 1).Value)
-                    Remove_Non_Printables(column_value_D)
+                    previous_value_C = Trim(objWS.Range(cell_number & loop_counter - 1).Value)
+                    Remove_Non_Printables(previous_value_C)
 
                     cell_number = "D"
 
-                    column_value_E = Trim(objWS.Range(cell_number & loop_counter).Value)
-                    Remove_Non_Printables(column_value_E)
+                    column_value_D = Trim(objWS.Range(cell_number & loop_counter).Value)
+                    Remove_Non_Printables(column_value_D)
 
-                    column_value_F = Trim(objWS.Range(cell_number & loop_counter - 1).Value)
-                    Remove_Non_Printables(column_value_F)
+                    previous_value_D = Trim(objWS.Range(cell_number & loop_counter - 1).Value)
+                    Remove_Non_Printables(previous_value_D)
 
                     ' Only adjacent rows are compared. The same B, C and D separated by another
                     ' row are not reported.
-                    If column_value_A = column_value_B And column_value_C = column_value_D And column_value_E = column_value_F Then
+                    If column_value_B = previous_value_B And column_value_C = previous_value_C And column_value_D = previous_value_D Then
                         Report("Column_B_Duplicates", loop_counter, "")
                     End If
 
