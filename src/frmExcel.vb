@@ -506,7 +506,7 @@ Public Class frmExcel
     Private Sub Column_A_Duplicate_Check(ByRef objWS)
 
         Dim column_value As String
-        Dim column_value_B As String
+        Dim column_value_I As String
         Dim cell_number As String
 
         Dim row_count As Integer
@@ -535,12 +535,12 @@ Public Class frmExcel
             If column_value.Length <> 0 Then
 
                 cell_number = "I"
-                column_value_B = Trim(objWS.Range(cell_number & loop_counter).Value)
-                Remove_Non_Printables(column_value_B)
+                column_value_I = Trim(objWS.Range(cell_number & loop_counter).Value)
+                Remove_Non_Printables(column_value_I)
 
                 ' The key is column A followed directly by column I. The same part under two
                 ' different parents therefore gives two different keys and is not reported.
-                concat_string = column_value & column_value_B
+                concat_string = column_value & column_value_I
                 array_index = array_index + 1
 
                 string_array(array_index) = concat_string
@@ -558,10 +558,10 @@ Public Class frmExcel
             If column_value.Length <> 0 Then
 
                 cell_number = "I"
-                column_value_B = Trim(objWS.Range(cell_number & loop_counter).Value)
-                Remove_Non_Printables(column_value_B)
+                column_value_I = Trim(objWS.Range(cell_number & loop_counter).Value)
+                Remove_Non_Printables(column_value_I)
 
-                concat_string = column_value & column_value_B
+                concat_string = column_value & column_value_I
 
                 ' Each key is compared against every stored key. Its own entry is the first match
                 ' and only sets duplicate_found. A second match is reported, its entry is tagged
