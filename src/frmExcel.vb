@@ -848,7 +848,7 @@ Public Class frmExcel
         ' Error if any comma is encountered in any column in the worksheet
 
         Dim column_value As String
-        Dim cell_value As String
+        Dim cell_number As String
 
         Dim row_count As Integer
         Dim loop_counter As Integer
@@ -859,9 +859,9 @@ Public Class frmExcel
 
             ' Column A
 
-            cell_value = "A"
+            cell_number = "A"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
@@ -870,9 +870,9 @@ Public Class frmExcel
 
             ' Column B
 
-            cell_value = "B"
+            cell_number = "B"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
@@ -881,9 +881,9 @@ Public Class frmExcel
 
             ' Column C
 
-            cell_value = "C"
+            cell_number = "C"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
@@ -892,9 +892,9 @@ Public Class frmExcel
 
             ' Column D
 
-            cell_value = "D"
+            cell_number = "D"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
@@ -903,9 +903,9 @@ Public Class frmExcel
 
             ' Column E
 
-            cell_value = "E"
+            cell_number = "E"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
@@ -914,9 +914,9 @@ Public Class frmExcel
 
             ' Column F
 
-            cell_value = "F"
+            cell_number = "F"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
@@ -925,9 +925,9 @@ Public Class frmExcel
 
             ' Column G
 
-            cell_value = "G"
+            cell_number = "G"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
@@ -936,9 +936,9 @@ Public Class frmExcel
 
             ' Column H
 
-            cell_value = "H"
+            cell_number = "H"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
@@ -947,9 +947,9 @@ Public Class frmExcel
 
             ' Column I
 
-            cell_value = "I"
+            cell_number = "I"
 
-            column_value = Trim(objWS.Range(cell_value & loop_counter).Value)
+            column_value = Trim(objWS.Range(cell_number & loop_counter).Value)
             Remove_Non_Printables(column_value)
 
             If (InStr(column_value, ",") <> 0) Then
