@@ -963,14 +963,14 @@ Public Class frmExcel
 
         ' Error if the worksheet does not contain exactly 9 columns
 
-        Dim column_value As Integer
+        Dim column_count As Integer
 
-        column_value = objWS.UsedRange.Columns.Count
+        column_count = objWS.UsedRange.Columns.Count
 
-        If column_value <> 9 Then
+        If column_count <> 9 Then
             Column_Switch = True
             ' The actual column count is passed as the number so the message can state it.
-            Report("Check_Columns", column_value, "")
+            Report("Check_Columns", column_count, "")
         End If
 
     End Sub
@@ -978,13 +978,13 @@ Public Class frmExcel
 
         ' Error if there are more than 1 worksheet contained in the workbook
 
-        Dim sheet_value As Integer
+        Dim sheet_count As Integer
         ' Reads the workbook field objWB; the objWS parameter is not used.
-        sheet_value = objWB.Worksheets.Count
+        sheet_count = objWB.Worksheets.Count
 
-        If sheet_value <> 1 Then
+        If sheet_count <> 1 Then
             Sheet_Switch = True
-            Report("Check_Sheets", sheet_value, "")
+            Report("Check_Sheets", sheet_count, "")
         End If
 
     End Sub
